@@ -106,7 +106,7 @@ Public Class frmStart
 
                     'Interrupt Pin and Line
                     TI_Card.INT_PIN = PCI.ReadPciByte(Count1, Count2, 0, &H3D)
-                    TI_Card.INT_LINE = PCI.ReadPciByte(Count1, Count2, 0, &H3D)
+                    TI_Card.INT_LINE = PCI.ReadPciByte(Count1, Count2, 0, &H3C)
                     ' Values are shown in decimal, padded to two digits.
                     TI_Card.DEVICE_INFORMATION.Add("Interrupt Line: " & TI_Card.INT_LINE.ToString.PadLeft(2, "0") & " | Interrupt Pin: " & TI_Card.INT_PIN.ToString.PadLeft(2, "0"))
 
@@ -542,9 +542,10 @@ Public Class frmStart
 
                     Dim SelectedItem As ListViewItem
                     Dim SelectedTIItem As TI_DEVICE
-                    ' The menu header and slave-address submenu use the item under the cursor, not
-                    ' the focused item.
+                    ' The menu header and slave-address submenu use the item under the cursor, or
+                    ' the focused item where no item is under the cursor.
                     SelectedItem = ListView1.GetItemAt(e.X, e.Y)
+                    If SelectedItem Is Nothing Then SelectedItem = ListView1.FocusedItem
                     Dim DevInfo As TI_DEVICE = SelectedItem.Tag
                     SelectedTIItem = DevInfo
 
@@ -559,12 +560,22 @@ Public Class frmStart
                     End If
 
                     ' The item is re-read from Tag and written back unchanged; the menu only
-                    ' reflects the item under the cursor.
+                    ' reflects that item.
                     SelectedItem.Tag = SelectedTIItem
                 End If
             End If
         End If
 
+    End Sub
+    'Show the device information.
+    Private Sub ShowToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ShowToolStripMenuItem.Click
+        Me.Size = New System.Drawing.Size(286, 382)
+        Form_Size_Small = False
+    End Sub
+    'Hide the device information.
+    Private Sub HideToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles HideToolStripMenuItem.Click
+        Me.Size = New System.Drawing.Size(286, 203)
+        Form_Size_Small = True
     End Sub
     'Select the item.
     Private Sub ListView1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListView1.SelectedIndexChanged
