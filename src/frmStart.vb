@@ -361,6 +361,7 @@ Public Class frmStart
             Case "AC42104C"     '      Serial      PCI4451
                 Return 2
             Case "AC35104C"     '      Serial      PCI1225
+                Return 1
             Case "AC19104C"     '      ???         Parralel    PCI1130
                 Return 1
             Case "8019104C", "8021104C", "8022104C", "8023104C", "8026104C" 'GP2IIC 1394

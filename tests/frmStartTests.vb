@@ -8,10 +8,10 @@ Public Class frmStartTests
         Run(Sub(Main)
                 Dim Items As ListViewItem() = Main.ListView1.Items.Cast(Of ListViewItem).ToArray
                 'The other vendor, the type 2 device and the PCI4520 behind the 8235104C are not listed.
-                Assert.Equal({"PCIxx20", "PCI1520", "TSB43AB22", "TSB12LV26"}, Items.Select(Function(I) I.Text))
-                Assert.Equal("4 Devices Found", Main.GroupBox1.Text)
-                Assert.Equal({True, False, True, False}, Items.Select(Function(I) Device(I).EEPROM_PRESENT))
-                Assert.Equal({0, 1, 0, 1}, Items.Select(Function(I) I.ImageIndex))
+                Assert.Equal({"PCIxx20", "PCI1520", "PCI1225", "TSB43AB22", "TSB12LV26"}, Items.Select(Function(I) I.Text))
+                Assert.Equal("5 Devices Found", Main.GroupBox1.Text)
+                Assert.Equal({True, False, True, True, False}, Items.Select(Function(I) Device(I).EEPROM_PRESENT))
+                Assert.Equal({0, 1, 0, 0, 1}, Items.Select(Function(I) I.ImageIndex))
                 Assert.Equal(Color.Red, Items(1).ForeColor)
                 Assert.Equal(2, Answered.Count)
                 Assert.StartsWith("Welcome to the WinROM 3 BETA", Answered(0))
@@ -22,7 +22,7 @@ Public Class frmStartTests
     <Fact>
     Public Sub One_device_found_is_singular()
         'Empty the slots of all TI devices but the PCIxx20 for this scan.
-        Dim Hidden As Int32()() = {New Int32() {0, 3}, New Int32() {0, 4}, New Int32() {1, 0}, New Int32() {1, 1}}
+        Dim Hidden As Int32()() = {New Int32() {0, 3}, New Int32() {0, 4}, New Int32() {0, 5}, New Int32() {1, 0}, New Int32() {1, 1}}
         For Each Slot As Int32() In Hidden
             PCI.WritePciByte(Slot(0), Slot(1), 0, 0, &HFF)
         Next
