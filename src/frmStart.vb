@@ -58,7 +58,6 @@ Public Class frmStart
         Dim Count2 As Int32 = 0
 
         Dim CurrentSavedValue As UInt32 = Nothing
-        Dim LSB8 As Byte = 0
 
         Dim DIVIDER As String = ControlChars.CrLf & "******" & ControlChars.CrLf & "WinROM 3" & ControlChars.CrLf & "Version: 1.00 BETA" & ControlChars.CrLf & "© 2009 Sam Porter." & ControlChars.CrLf & "All rights reserved." & ControlChars.CrLf & "******"
 
@@ -180,7 +179,7 @@ Public Class frmStart
                         'Add to listview
                         ListView1.Items.Add(ListViewItemLocal)
                     Else 'NOT SUPPORTED YET.
-                        MessageBox.Show("WinROM does not support the Texas Instruments " & TI_Card.FRIENDLY_NAME.ToString & ".", "WinROM3", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                        MessageBox.Show("WinROM does not support the Texas Instruments " & TI_Card.FRIENDLY_NAME & ".", "WinROM3", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     End If
                 End If
             Next Count2
@@ -455,9 +454,8 @@ Public Class frmStart
         For Each LVI In ListView1.SelectedItems
             'Set the tag to the local TI device.
 
-            Dim DevInfo As TI_DEVICE = LVI.Tag
             ' The copy is enough here because nothing is written back.
-            LocalTIDevice = DevInfo
+            LocalTIDevice = LVI.Tag
 
             ' Exit Sub stops at the first selected device without an EEPROM. MultiSelect is False,
             ' so at most one item is selected.
@@ -493,8 +491,7 @@ Public Class frmStart
 
         For Each LVI In ListView1.Items
             'Set the tag to the local TI device.
-            Dim DevInfo As TI_DEVICE = LVI.Tag
-            LocalTIDevice = DevInfo
+            LocalTIDevice = LVI.Tag
 
             If LocalTIDevice.EEPROM_TYPE = 3 Then 'Generic OHCI
                 ' This puts back the byte saved during the scan. Only listed type 3 devices were
@@ -547,8 +544,7 @@ Public Class frmStart
                     ' the focused item where no item is under the cursor.
                     SelectedItem = ListView1.GetItemAt(e.X, e.Y)
                     If SelectedItem Is Nothing Then SelectedItem = ListView1.FocusedItem
-                    Dim DevInfo As TI_DEVICE = SelectedItem.Tag
-                    SelectedTIItem = DevInfo
+                    SelectedTIItem = SelectedItem.Tag
 
                     DetailsToolStripMenuItem.Text = "Texas Instruments " & SelectedTIItem.FRIENDLY_NAME
 
@@ -591,8 +587,7 @@ Public Class frmStart
                 Dim SelectedItem As ListViewItem
                 Dim SelectedTIItem As TI_DEVICE
                 SelectedItem = ListView1.SelectedItems(0)
-                Dim DevInfo As TI_DEVICE = SelectedItem.Tag
-                SelectedTIItem = DevInfo
+                SelectedTIItem = SelectedItem.Tag
 
                 'Set the EEPROM Slave Address
                 SelectedTIItem.EEPROM_SLAVE_ADDRESS = Byte.Parse(ToolStripComboBox1.Text.Substring(2, 2), System.Globalization.NumberStyles.HexNumber)
