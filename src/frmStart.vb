@@ -54,18 +54,18 @@ Public Class frmStart
                 End
         End Select
 
-        Dim Count1 As Int32 = 0
-        Dim Count2 As Int32 = 0
+        Dim BusNumber As Int32 = 0
+        Dim DeviceNumber As Int32 = 0
 
         Dim CurrentSavedValue As UInt32 = Nothing
 
         Dim DIVIDER As String = ControlChars.CrLf & "******" & ControlChars.CrLf & "WinROM 3" & ControlChars.CrLf & "Version: 1.00 BETA" & ControlChars.CrLf & "© 2009 Sam Porter." & ControlChars.CrLf & "All rights reserved." & ControlChars.CrLf & "******"
 
         ' This scans 256 buses times 32 devices, 8192 reads in all, and checks function 0 only.
-        For Count1 = 0 To 255 'Bus Number
-            For Count2 = 0 To 31 'Device Number
+        For BusNumber = 0 To 255
+            For DeviceNumber = 0 To 31
                 'SHOULD BE 8-BIT "Enable Bit" + 8-Bit Bus + 5-Bit Device + 3-bit Func.
-                CurrentSavedValue = PCI.ReadPciDword(Count1, Count2, 0, 0)
+                CurrentSavedValue = PCI.ReadPciDword(BusNumber, DeviceNumber, 0, 0)
                 ' The dword at configuration offset 0 holds the device ID in its upper 16 bits and
                 ' the vendor ID in its lower 16, so "X8" formatting puts the vendor in the last
                 ' four hex digits. For example, 0xAC8D104C formats as "AC8D104C" and matches
@@ -95,8 +95,8 @@ Public Class frmStart
                     TI_Card.DEVICE_INFORMATION = New ArrayList
 
                     'Connection and location
-                    TI_Card.BUS_NUMBER = CByte(Count1) '0xFF = 255  0x1F = 31
-                    TI_Card.DEVICE_NUMBER = CByte(Count2)
+                    TI_Card.BUS_NUMBER = CByte(BusNumber) '0xFF = 255  0x1F = 31
+                    TI_Card.DEVICE_NUMBER = CByte(DeviceNumber)
                     TI_Card.FUNCTION_NUMBER = 0
 
                     'Device ID
@@ -104,28 +104,28 @@ Public Class frmStart
                     TI_Card.DEVICE_INFORMATION.Add("Device ID: " & TI_Card.DEVICE_ID.ToString("X8") & "h")
 
                     'Interrupt Pin and Line
-                    TI_Card.INT_PIN = PCI.ReadPciByte(Count1, Count2, 0, &H3D)
-                    TI_Card.INT_LINE = PCI.ReadPciByte(Count1, Count2, 0, &H3C)
+                    TI_Card.INT_PIN = PCI.ReadPciByte(BusNumber, DeviceNumber, 0, &H3D)
+                    TI_Card.INT_LINE = PCI.ReadPciByte(BusNumber, DeviceNumber, 0, &H3C)
                     ' Values are shown in decimal, padded to two digits.
                     TI_Card.DEVICE_INFORMATION.Add("Interrupt Line: " & TI_Card.INT_LINE.ToString.PadLeft(2, "0") & " | Interrupt Pin: " & TI_Card.INT_PIN.ToString.PadLeft(2, "0"))
 
                     'Sub-System Vendor ID
-                    TI_Card.SSVID = PCI.ReadPciDword(Count1, Count2, 0, &H40)
+                    TI_Card.SSVID = PCI.ReadPciDword(BusNumber, DeviceNumber, 0, &H40)
                     TI_Card.DEVICE_INFORMATION.Add("Subsystem VID: " & TI_Card.SSVID.ToString("X8") & "h")
 
                     'Base Class, Sub Class
-                    TI_Card.CLASS_CODE = PCI.ReadPciByte(Count1, Count2, 0, &HB)
-                    TI_Card.SUB_CLASS = PCI.ReadPciByte(Count1, Count2, 0, &HA)
+                    TI_Card.CLASS_CODE = PCI.ReadPciByte(BusNumber, DeviceNumber, 0, &HB)
+                    TI_Card.SUB_CLASS = PCI.ReadPciByte(BusNumber, DeviceNumber, 0, &HA)
                     ' Class values are shown in decimal padded to three digits, so class 0x0C
                     ' shows as "012".
                     TI_Card.DEVICE_INFORMATION.Add("Base Class: " & TI_Card.CLASS_CODE.ToString.PadLeft(3, "0") & " | Sub Class: " & TI_Card.SUB_CLASS.ToString.PadLeft(3, "0"))
 
                     'Memory Base address, used against EEPROM
-                    TI_Card.BASE_ADDRESS = (PCI.ReadPciDword(Count1, Count2, 0, &H10) And Not &HF)
+                    TI_Card.BASE_ADDRESS = (PCI.ReadPciDword(BusNumber, DeviceNumber, 0, &H10) And Not &HF)
                     TI_Card.DEVICE_INFORMATION.Add("Base Address 0: " & TI_Card.BASE_ADDRESS.ToString("X8") & "h")
 
                     'Revision ID
-                    TI_Card.REVISION_ID = PCI.ReadPciByte(Count1, Count2, 0, &H8)
+                    TI_Card.REVISION_ID = PCI.ReadPciByte(BusNumber, DeviceNumber, 0, &H8)
                     TI_Card.DEVICE_INFORMATION.Add("Silicon Revision ID: " & TI_Card.REVISION_ID)
 
                     'EEPROM TYPE
@@ -182,8 +182,8 @@ Public Class frmStart
                         MessageBox.Show("WinROM does not support the Texas Instruments " & TI_Card.FRIENDLY_NAME & ".", "WinROM3", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                     End If
                 End If
-            Next Count2
-        Next Count1
+            Next DeviceNumber
+        Next BusNumber
 
         'Check if no devices were found.
         Select Case ListView1.Items.Count
