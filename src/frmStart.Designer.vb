@@ -25,11 +25,11 @@ Partial Class frmStart
         Me.ColumnHeader1 = CType(New System.Windows.Forms.ColumnHeader, System.Windows.Forms.ColumnHeader)
         Me.ImageList1 = New System.Windows.Forms.ImageList(Me.components)
         Me.ContextMenuStrip1 = New System.Windows.Forms.ContextMenuStrip(Me.components)
-        Me.DetailsToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
-        Me.EEPROMSlaveAddressToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.DeviceNameToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.DeviceDetailsToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.ShowToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.HideToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
-        Me.EEPROMSlaveAddressToolStripMenuItem1 = New System.Windows.Forms.ToolStripMenuItem
+        Me.EEPROMSlaveAddressToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.ToolStripMenuItem2 = New System.Windows.Forms.ToolStripMenuItem
         Me.SetNewSlaveAddressToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.ToolStripComboBox1 = New System.Windows.Forms.ToolStripComboBox
@@ -74,23 +74,23 @@ Partial Class frmStart
         '
         'ContextMenuStrip1
         '
-        Me.ContextMenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.DetailsToolStripMenuItem, Me.EEPROMSlaveAddressToolStripMenuItem, Me.EEPROMSlaveAddressToolStripMenuItem1})
+        Me.ContextMenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.DeviceNameToolStripMenuItem, Me.DeviceDetailsToolStripMenuItem, Me.EEPROMSlaveAddressToolStripMenuItem})
         Me.ContextMenuStrip1.Name = "ContextMenuStrip1"
         Me.ContextMenuStrip1.Size = New System.Drawing.Size(196, 70)
         Me.ContextMenuStrip1.Text = "Test"
         '
-        'DetailsToolStripMenuItem
+        'DeviceNameToolStripMenuItem
         '
-        Me.DetailsToolStripMenuItem.Name = "DetailsToolStripMenuItem"
-        Me.DetailsToolStripMenuItem.Size = New System.Drawing.Size(195, 22)
-        Me.DetailsToolStripMenuItem.Text = "Device Name"
+        Me.DeviceNameToolStripMenuItem.Name = "DeviceNameToolStripMenuItem"
+        Me.DeviceNameToolStripMenuItem.Size = New System.Drawing.Size(195, 22)
+        Me.DeviceNameToolStripMenuItem.Text = "Device Name"
         '
-        'EEPROMSlaveAddressToolStripMenuItem
+        'DeviceDetailsToolStripMenuItem
         '
-        Me.EEPROMSlaveAddressToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ShowToolStripMenuItem, Me.HideToolStripMenuItem})
-        Me.EEPROMSlaveAddressToolStripMenuItem.Name = "EEPROMSlaveAddressToolStripMenuItem"
-        Me.EEPROMSlaveAddressToolStripMenuItem.Size = New System.Drawing.Size(195, 22)
-        Me.EEPROMSlaveAddressToolStripMenuItem.Text = "Device Details"
+        Me.DeviceDetailsToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ShowToolStripMenuItem, Me.HideToolStripMenuItem})
+        Me.DeviceDetailsToolStripMenuItem.Name = "DeviceDetailsToolStripMenuItem"
+        Me.DeviceDetailsToolStripMenuItem.Size = New System.Drawing.Size(195, 22)
+        Me.DeviceDetailsToolStripMenuItem.Text = "Device Details"
         '
         'ShowToolStripMenuItem
         '
@@ -104,12 +104,12 @@ Partial Class frmStart
         Me.HideToolStripMenuItem.Size = New System.Drawing.Size(103, 22)
         Me.HideToolStripMenuItem.Text = "Hide"
         '
-        'EEPROMSlaveAddressToolStripMenuItem1
+        'EEPROMSlaveAddressToolStripMenuItem
         '
-        Me.EEPROMSlaveAddressToolStripMenuItem1.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripMenuItem2, Me.SetNewSlaveAddressToolStripMenuItem})
-        Me.EEPROMSlaveAddressToolStripMenuItem1.Name = "EEPROMSlaveAddressToolStripMenuItem1"
-        Me.EEPROMSlaveAddressToolStripMenuItem1.Size = New System.Drawing.Size(195, 22)
-        Me.EEPROMSlaveAddressToolStripMenuItem1.Text = "EEPROM Slave Address"
+        Me.EEPROMSlaveAddressToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripMenuItem2, Me.SetNewSlaveAddressToolStripMenuItem})
+        Me.EEPROMSlaveAddressToolStripMenuItem.Name = "EEPROMSlaveAddressToolStripMenuItem"
+        Me.EEPROMSlaveAddressToolStripMenuItem.Size = New System.Drawing.Size(195, 22)
+        Me.EEPROMSlaveAddressToolStripMenuItem.Text = "EEPROM Slave Address"
         '
         'ToolStripMenuItem2
         '
@@ -191,11 +191,11 @@ Partial Class frmStart
     Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
     Friend WithEvents ImageList1 As System.Windows.Forms.ImageList
     Friend WithEvents ContextMenuStrip1 As System.Windows.Forms.ContextMenuStrip
-    Friend WithEvents DetailsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents EEPROMSlaveAddressToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DeviceNameToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DeviceDetailsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ShowToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents HideToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents EEPROMSlaveAddressToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents EEPROMSlaveAddressToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolStripMenuItem2 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents SetNewSlaveAddressToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ToolStripComboBox1 As System.Windows.Forms.ToolStripComboBox

@@ -546,14 +546,14 @@ Public Class frmStart
                     If SelectedItem Is Nothing Then SelectedItem = ListView1.FocusedItem
                     SelectedTIItem = SelectedItem.Tag
 
-                    DetailsToolStripMenuItem.Text = "Texas Instruments " & SelectedTIItem.FRIENDLY_NAME
+                    DeviceNameToolStripMenuItem.Text = "Texas Instruments " & SelectedTIItem.FRIENDLY_NAME
 
 
                     If SelectedTIItem.EEPROM_PRESENT = False Then
                         ' Devices without an EEPROM do not offer the slave-address submenu.
-                        EEPROMSlaveAddressToolStripMenuItem1.Visible = False
+                        EEPROMSlaveAddressToolStripMenuItem.Visible = False
                     Else
-                        EEPROMSlaveAddressToolStripMenuItem1.Visible = True
+                        EEPROMSlaveAddressToolStripMenuItem.Visible = True
                     End If
 
                     ' The item is re-read from Tag and written back unchanged; the menu only

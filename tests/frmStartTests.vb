@@ -87,7 +87,7 @@ Public Class frmStartTests
                 Dim Blank As New MouseEventArgs(MouseButtons.Right, 1, 5, Main.ListView1.ClientSize.Height - 5, 0)
                 Assert.Null(Main.ListView1.GetItemAt(Blank.X, Blank.Y))
                 GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Main.ListView1, {Blank})
-                Assert.Equal("Texas Instruments PCI1520", Main.DetailsToolStripMenuItem.Text)
+                Assert.Equal("Texas Instruments PCI1520", Main.DeviceNameToolStripMenuItem.Text)
                 Main.ContextMenuStrip1.Close()
             End Sub)
     End Sub
